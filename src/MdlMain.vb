@@ -160,6 +160,27 @@ Module MdlMain
     Public KanriTMP(4) As String ' tmp
 
     ''' <summary>
+    ''' プログラムの開始。設定を読み、編集モードメニューを出し、選んだモードを写真編集へ渡す。
+    ''' 写真編集はこのプログラムにないので、選択は標準出力に一行で渡す。
+    ''' </summary>
+    <STAThread()> _
+    Sub Main()
+        SetupIni_L()
+        If Cxl = True Then      'setup.iniがない、版が違う、読めない時は初期値で書き直す
+            SetupIni_R()
+            Cxl = False
+            SetupIni_L()
+        End If
+        FrmMainMenu.ShowDialog()
+        If Cxl = True Then Exit Sub     'キャンセルで終了
+        If DN = " 【電子納品モード】" Then
+            frmDenChange.ShowDialog()   '選んだ要領、基準の確認と変更
+        End If
+        SetupIni_S()
+        Console.WriteLine(DN & " " & DN_G & " " & DN_P & " " & PathName)
+    End Sub
+
+    ''' <summary>
     ''' Writes a fresh setup.ini with default values, one per line, in the order SetupIni_L reads
     ''' them.
     ''' </summary>

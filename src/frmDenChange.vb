@@ -63,6 +63,8 @@ Public Class frmDenChange
                 cbAN2.SelectedIndex = 2
             Case "デジタル18.1"
                 cbAN2.SelectedIndex = 3
+            Case "デジタル16.6"
+                cbAN2.SelectedIndex = 4
         End Select
 
     End Sub
