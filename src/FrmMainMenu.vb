@@ -103,15 +103,13 @@ Public Class FrmMainMenu
                         DN_P = "デジタル16.6"
                 End Select
             Else
-                ' DN is set before the dialog opens, so it keeps this value even when the dialog
-                ' is cancelled.
-                DN = " 【工事写真モード】"
                 With OpenFileDialog1
                     .Filter = "対応ﾌｧｲﾙ(*.wpf,*.wpb)|*.wpf;*.wpb|標準ﾌｧｲﾙ(*.wpf)|*.wpf|ﾊﾞｲﾅﾘﾌｧｲﾙ(*.wpb)|*.wpb|すべてのﾌｧｲﾙ(*.*)|*.*"
                     Dim dr As DialogResult = .ShowDialog()
-                    ' On cancel the menu stays open and PathName is left unchanged, so the user
-                    ' can pick again.
+                    ' On cancel the menu stays open and DN and PathName are left unchanged, so the
+                    ' user can pick again.
                     If dr = Windows.Forms.DialogResult.Cancel Then Exit Sub
+                    DN = " 【工事写真モード】"
                     PathName = .FileName
                 End With
             End If
