@@ -309,17 +309,17 @@ Module MdlMain
     Sub SetupIni_L()
         Dim IniFile As Short
         Dim Text1 As String = ""
-        Dim menuLine As String
-        Dim TimeC As Short
+        Dim IniLine As String
+        Dim DCount As Short
         Dim i As Short
 
         Try '保存ディレクトリがない場合は下の部分でエラー
             IniFile = FreeFile()
             FileOpen(IniFile, EnvPath & "\setup.ini", OpenMode.Input)
-            menuLine = LineInput(IniFile)
+            IniLine = LineInput(IniFile)
             ' Any other version string rejects the whole file. Cxl tells the caller to rewrite it
             ' with the defaults.
-            If menuLine <> "8.0.0" Then
+            If IniLine <> "8.0.0" Then
                 FileClose(IniFile)
                 Cxl = True
             Else
@@ -372,15 +372,15 @@ Module MdlMain
                 D_FileName = LineInput(IniFile)
 
                 Do '１列ずつ読む
-                    menuLine = LineInput(IniFile)
+                    IniLine = LineInput(IniFile)
                     ' A caption line whose text is exactly the end marker ends the block early.
                     ' The lines after it would then be read as the fields that follow.
-                    If menuLine = "コメント終了サイン" Then
+                    If IniLine = "コメント終了サイン" Then
                         Exit Do
                     Else
-                        Text1 = Text1 + menuLine + vbNewLine    'vbnewlineはキャリッジ制御を役割
+                        Text1 = Text1 + IniLine + vbNewLine    'vbnewlineはキャリッジ制御を役割
                     End If
-                Loop Until menuLine = "コメント終了サイン"
+                Loop Until IniLine = "コメント終了サイン"
                 ' Drops the trailing vbNewLine (two characters, CR and LF). For example, lines "a"
                 ' and "b" build "a" CRLF "b" CRLF, which becomes "a" CRLF "b". A block needs at
                 ' least one line before the end marker, otherwise the length here goes negative.
@@ -389,29 +389,29 @@ Module MdlMain
                 D_Text1 = Text1
                 Text1 = ""
                 Do '１列ずつ読む
-                    menuLine = LineInput(IniFile)
-                    If menuLine = "コメント終了サイン" Then
+                    IniLine = LineInput(IniFile)
+                    If IniLine = "コメント終了サイン" Then
                         Exit Do
                     Else
-                        Text1 = Text1 + menuLine + vbNewLine    'vbnewlineはキャリッジ制御を役割
+                        Text1 = Text1 + IniLine + vbNewLine    'vbnewlineはキャリッジ制御を役割
                     End If
-                Loop Until menuLine = "コメント終了サイン"
+                Loop Until IniLine = "コメント終了サイン"
                 Text1 = Left(Text1, Len(Text1) - 2)       '改行分だけカット
                 D_Text2 = Text1
 
                 Text1 = ""
                 ' The count must match the 24 lines written for D_SText.
                 For i = 0 To 23
-                    menuLine = LineInput(IniFile)
-                    D_SText(i) = menuLine
+                    IniLine = LineInput(IniFile)
+                    D_SText(i) = IniLine
                 Next i
                 D_DateH = LineInput(IniFile)
                 D_DateP = LineInput(IniFile)
                 ' The count must match the nine DenText lines.
-                For TimeC = 0 To 8
-                    menuLine = LineInput(IniFile)
-                    DenText(TimeC) = menuLine
-                Next TimeC
+                For DCount = 0 To 8
+                    IniLine = LineInput(IniFile)
+                    DenText(DCount) = IniLine
+                Next DCount
                 D_SaveOPT = LineInput(IniFile)
                 D_TojiSC = LineInput(IniFile)
                 D_TojiSM = LineInput(IniFile)
