@@ -429,14 +429,9 @@ Module MdlMain
     ''' created here, so EnvPath must already exist.
     ''' </summary>
     Sub SetupIni_S()
-        Dim menuText As String
-        Dim menuFile As String
         Dim IniFile As Short
         Dim i As Short
         Dim DCount As Short
-
-        menuFile = EnvPath & "\setup.ini"
-        menuText = ""
 
         IniFile = FreeFile()
         FileOpen(IniFile, EnvPath & "\setup.ini", OpenMode.Output)
