@@ -104,11 +104,10 @@ Public Class FrmMainMenu
                 End Select
             Else
                 With OpenFileDialog1
-                    .Filter = "対応ﾌｧｲﾙ(*.wpf,*.wpb)|*.wpf;*.wpb|標準ﾌｧｲﾙ(*.wpf)|*.wpf|ﾊﾞｲﾅﾘﾌｧｲﾙ(*.wpb)|*.wpb|すべてのﾌｧｲﾙ(*.*)|*.*"
-                    Dim dr As DialogResult = .ShowDialog()
+                    .Filter = FileFilter
                     ' On cancel the menu stays open and DN and PathName are left unchanged, so the
                     ' user can pick again.
-                    If dr = Windows.Forms.DialogResult.Cancel Then Exit Sub
+                    If .ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
                     DN = " 【工事写真モード】"
                     PathName = .FileName
                 End With
