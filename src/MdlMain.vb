@@ -144,9 +144,9 @@ Module MdlMain
     Public DrawReset As Boolean         '描画設定保存
     Public DrawLocate As Drawing.Point  'DrawPanel座標移動用
     Public BmpTemp As Bitmap            '描画一時
-    Public DN As String                 'デジカメパス＋プリント
-    Public DN_G As String               '議事録デフォルト
-    Public DN_P As String               'プリント写真パス
+    Public DN As String                 '編集モード
+    Public DN_G As String               '電子納品要領
+    Public DN_P As String               '写真管理基準
     Public CusCap As Short              '押印サブルーチンで利用（小物：モノサイズ変更時の補正）
     Public PathName As String           '現在読み込んでいるファイル
     Public PathNameB As String          'バックアップファイルパス
